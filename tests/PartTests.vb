@@ -1,0 +1,46 @@
+Imports System.Diagnostics
+Imports 标题生成器
+
+Public Class StartTests
+    Private Shared ReadOnly vPart As String = GetType(From1).Assembly.Location
+
+    <Fact>
+    Sub WithoutTheLaunchersTokenThePartEndsByItself()
+        Dim vProcess As Process = Process.Start(New ProcessStartInfo("mono", """" & vPart & """") With {.UseShellExecute = False})
+        Assert.True(vProcess.WaitForExit(30000))
+    End Sub
+
+    <Fact>
+    Sub WithTheLaunchersTokenTheMainWindowStaysOpen()
+        If Now.Second > 45 Then Threading.Thread.Sleep((61 - Now.Second) * 1000)
+        Dim vToken As String = New cmd5().MD5((Now.Year + Now.Month + Now.Day + Now.Minute).ToString())
+        Dim vProcess As Process = Process.Start(New ProcessStartInfo("mono", """" & vPart & """ " & vToken) With {.UseShellExecute = False})
+        Try
+            Assert.False(vProcess.WaitForExit(10000))
+        Finally
+            vProcess.Kill()
+        End Try
+    End Sub
+End Class
+
+Public Class RegionTests
+    <Theory>
+    <InlineData("中国", "北京", "黑龙江")>
+    <InlineData("广东", "广东", "深圳")>
+    <InlineData("直辖市", "北京", "重庆")>
+    <InlineData("内蒙", "内蒙", "包头")>
+    <InlineData("一线强", "北京", "上海")>
+    <InlineData("二线城市", "杭州", "无锡")>
+    <InlineData("一二三线", "北京", "江门")>
+    Sub ChoosingARegionFillsTheRegionList(vRegion As String, vFirst As String, vOther As String)
+        RunSta(Sub()
+                   Dim vForm As From1 = NewFrom1()
+                   vForm.CmbDq.SelectedIndex = vForm.CmbDq.Items.IndexOf(vRegion)
+                   Dim vCities() As String = Items(vForm.Lstdq)
+                   Assert.Equal(vFirst, vCities(0))
+                   Assert.Contains(vOther, vCities)
+                   Assert.DoesNotContain("直辖市", vCities)
+                   Assert.DoesNotContain(vCities, Function(x) x.Trim() = "")
+               End Sub)
+    End Sub
+End Class
