@@ -44,3 +44,28 @@ Public Class RegionTests
                End Sub)
     End Sub
 End Class
+
+Public Class InputDialogTests
+    <Fact>
+    Sub EditingAListTakesTheTypedLines()
+        RunSta(Sub()
+                   Dim vForm As From1 = NewFrom1()
+                   Answering(Sub() Raise(vForm, "ButKey_Click"), "abc" & vbLf & " def " & vbLf & vbLf & "ghi")
+                   Assert.Equal({"abc", "def", "ghi"}, Items(vForm.Lst1))
+                   Assert.Equal("abc^FGF^ def ^FGF^ghi^FGF^", CType(vForm.Lst1.Tag, Xml.XmlNode).InnerText)
+                   Assert.True(vForm.Enabled)
+                   Answering(Sub() Raise(vForm, "ButKey_Click"), New Object() {Nothing})
+                   Assert.Equal({"abc", "def", "ghi"}, Items(vForm.Lst1))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub EditingTheFormatsReplacesThemAndTakesTheFirst()
+        RunSta(Sub()
+                   Dim vForm As From1 = NewFrom1()
+                   Answering(Sub() Raise(vForm, "But_GeShi_Click"), "[型号][后缀]" & vbLf & "[地区][型号]")
+                   Assert.Equal({"[型号][后缀]", "[地区][型号]"}, Items(vForm.CmbGeshi))
+                   Assert.Equal("[型号][后缀]", vForm.CmbGeshi.Text)
+               End Sub)
+    End Sub
+End Class

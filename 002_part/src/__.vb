@@ -143,9 +143,13 @@ Module 函数
         My.Forms.Form_InputBox.TextBox1.Text = vDefaultText
         My.Forms.Form_InputBox.TopMost = vForm.TopMost
         My.Forms.Form_InputBox.ShowDialog(vForm)
+        ' Mono leaves the owner disabled when the dialog hides itself, so it is enabled again.
+        vForm.Enabled = True
         ' On cancel, this overload returns vDefaultText instead of "".
         If My.Forms.Form_InputBox.Tag = True Then
-            xText = My.Forms.Form_InputBox.TextBox1.Text
+            ' Lines joined with vbNewLine: a line typed under Mono ends in LF alone, and callers
+            ' split on vbNewLine.
+            xText = Join(My.Forms.Form_InputBox.TextBox1.Lines, vbNewLine)
         End If
         My.Forms.Form_InputBox.Close()
         Return xText
