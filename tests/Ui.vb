@@ -21,6 +21,9 @@ Module Ui
                                       Catch ex As Exception
                                           vError = ExceptionDispatchInfo.Capture(ex)
                                       End Try
+                                      For Each vForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                          vForm.Dispose()
+                                      Next
                                   End Sub)
         vThread.SetApartmentState(ApartmentState.STA)
         vThread.Start()
@@ -29,11 +32,13 @@ Module Ui
     End Sub
 
     ''' <summary>
-    ''' The main window as Program.Main takes it, after what From1_Load does past its start check.
+    ''' The main window as Program.Main takes it, shown; its Load, which ends the process without the
+    ''' launcher's token, is taken off, and what Load does after that check is done here.
     ''' </summary>
     Function NewFrom1() As From1
         Dim vForm As From1 = 标题生成器.My.MyProject.Forms.From1
-        Dim vHandle As IntPtr = vForm.Handle
+        RemoveHandler vForm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), vForm, "From1_Load"), EventHandler)
+        vForm.Show()
         Randomize()
         vForm.CmbDq.SelectedIndex = 0
         Raise(vForm, "ButNew_Click")
@@ -43,12 +48,16 @@ Module Ui
     ''' <summary>
     ''' Calls one of From1's private handlers, as its control's event would.
     ''' </summary>
-    Sub Raise(vForm As Form, vHandler As String)
-        vForm.GetType().GetMethod(vHandler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(vForm, New Object() {vForm, EventArgs.Empty})
+    Sub Raise(vForm As Form, vHandler As String, Optional vArgs As EventArgs = Nothing)
+        vForm.GetType().GetMethod(vHandler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(vForm, New Object() {vForm, If(vArgs, EventArgs.Empty)})
     End Sub
 
     Function Field(vObject As Object, vName As String) As Object
-        Return vObject.GetType().GetField(vName, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(vObject)
+        Dim vType As Type = vObject.GetType()
+        While vType.GetField(vName, BindingFlags.Instance Or BindingFlags.NonPublic) Is Nothing
+            vType = vType.BaseType
+        End While
+        Return vType.GetField(vName, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(vObject)
     End Function
 
     ''' <summary>

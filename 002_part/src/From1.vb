@@ -595,15 +595,12 @@ Public Class From1
 
     Private Sub ButNew_Click(sender As Object, e As System.EventArgs) Handles ButNew.Click
         If v已经编辑过 = True Then
-            ' Yes saves the current config through ButSave, while No resets it to a new one.
+            ' Yes saves the current config through ButSave first; either way a new one follows.
             If MsgBox("您已经修改过了配置文件，是否保存当前配置？", MsgBoxStyle.YesNo, "是否保存？") = MsgBoxResult.Yes Then
                 Me.ButSave.PerformClick()
-            Else
-                Me.NewBtXml()
             End If
-        Else
-            Me.NewBtXml()
         End If
+        Me.NewBtXml()
     End Sub
 
     Private Sub ButOpen_Click(sender As Object, e As System.EventArgs) Handles ButOpen.Click
