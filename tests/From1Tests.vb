@@ -19,6 +19,7 @@ Public Class ConfigurationTests
                                 {vForm.lbl_1, vForm.lbl_2, vForm.lbl_3, vForm.lbl_4, vForm.lbl_5, vForm.lbl_6, vForm.lbl_7, vForm.lbl_8, vForm.lbl_9, vForm.lbl_10, vForm.Lbl_DQ2}.Select(Function(x) x.Text))
                    Assert.Equal("2000", vForm.TxtNum.Text)
                    Assert.True(vForm.RbLbDq.Checked)
+                   Assert.Equal("TRUE", CType(vForm.RbLbDq.Tag, XmlNode).InnerText)
                    Assert.Empty(vForm.Lst1.Items)
                    Assert.Empty(vForm.LstDq2.Items)
                End Sub)
@@ -235,6 +236,9 @@ Public Class ResultTests
                    vForm.CmbDq.SelectedIndex = vForm.CmbDq.Items.IndexOf("一线强")
                    Raise(vForm, "But_Shell_Click")
                    Assert.Equal("A[型号]" & vbNewLine, vForm.TxtBt.Text)
+                   Answering(Sub() Raise(vForm, "ButNew_Click"), DialogResult.No)
+                   Raise(vForm, "From1_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                   Assert.Equal("型号", vForm.lbl_1.Text)
                    Raise(vForm, "lbl_2_DoubleClick")
                    vForm.txt_tem.Text = " "
                    Raise(vForm, "txt_tem_KeyDown", New KeyEventArgs(Keys.Enter))

@@ -61,7 +61,7 @@ Public Class From1
     Private Sub NewBtXml()
         v允许 = False
 
-        vXml.LoadXml("<?xml version=""1.0"" encoding=""utf-8""?><Root><Group Name=""配置""><Item Name=""产品名称"" Remark=""""></Item><Item Name=""标题"" Remark=""""></Item><Item Name=""ChkRnd"" Remark="""">FALSE</Item><Item Name=""TxtNum"" Remark="""">2000</Item><Item Name=""Chk_Jrdjg"" Remark="""">FALSE</Item><Item Name=""RbLbDq"" Remark="""">FALSE</Item><Item Name=""RbSjdq"" Remark="""">FALSE</Item></Group></Root>")
+        vXml.LoadXml("<?xml version=""1.0"" encoding=""utf-8""?><Root><Group Name=""配置""><Item Name=""产品名称"" Remark=""""></Item><Item Name=""标题"" Remark=""""></Item><Item Name=""ChkRnd"" Remark="""">FALSE</Item><Item Name=""TxtNum"" Remark="""">2000</Item><Item Name=""Chk_Jrdjg"" Remark="""">FALSE</Item><Item Name=""RbLbDq"" Remark="""">TRUE</Item><Item Name=""RbSjdq"" Remark="""">FALSE</Item></Group></Root>")
 
         CmbGeshi.Items.Clear()
         CmbGeshi.Text = ""
@@ -1266,8 +1266,8 @@ Public Class From1
     Private Sub txt_tem_LostFocus(sender As Object, e As System.EventArgs) Handles txt_tem.LostFocus
         Dim lbl As Label
         ' Empty input only hides the editor, so a label can never get a blank name and its
-        ' placeholder stays valid.
-        If txt_tem.Text.Trim.Length = 0 Then
+        ' placeholder stays valid. A hidden editor holds no pending rename.
+        If txt_tem.Text.Trim.Length = 0 OrElse txt_tem.Visible = False Then
             txt_tem.Visible = False
             Return
         End If
