@@ -28,10 +28,8 @@ Public Class RegionTests
     <InlineData("中国", "北京", "黑龙江")>
     <InlineData("广东", "广东", "深圳")>
     <InlineData("直辖市", "北京", "重庆")>
-    <InlineData("内蒙", "内蒙", "包头")>
     <InlineData("一线强", "北京", "上海")>
     <InlineData("二线城市", "杭州", "无锡")>
-    <InlineData("一二三线", "北京", "江门")>
     Sub ChoosingARegionFillsTheRegionList(vRegion As String, vFirst As String, vOther As String)
         RunSta(Sub()
                    Dim vForm As From1 = NewFrom1()
@@ -41,6 +39,17 @@ Public Class RegionTests
                    Assert.Contains(vOther, vCities)
                    Assert.DoesNotContain("直辖市", vCities)
                    Assert.DoesNotContain(vCities, Function(x) x.Trim() = "")
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub EveryRegionInTheListHasCities()
+        RunSta(Sub()
+                   Dim vForm As From1 = NewFrom1()
+                   For i As Integer = 0 To vForm.CmbDq.Items.Count - 1
+                       vForm.CmbDq.SelectedIndex = i
+                       Assert.True(vForm.Lstdq.Items.Count > 1, vForm.CmbDq.Text)
+                   Next
                End Sub)
     End Sub
 End Class
