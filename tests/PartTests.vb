@@ -1,4 +1,3 @@
-Imports System.Diagnostics
 Imports 标题生成器
 
 Public Class StartTests

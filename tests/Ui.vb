@@ -6,7 +6,7 @@ Imports 标题生成器
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Drives the title generator as Program.Main joins it, without its start check (see NOTES).
+''' Drives the title generator as Program.Main joins it, without its start check.
 ''' </summary>
 Module Ui
     ''' <summary>
