@@ -64,7 +64,7 @@ Public Class ConfigurationTests
                    Assert.Equal({"[品牌][型号]"}, Items(vForm.CmbGeshi))
                    Assert.Equal("[品牌][型号]", vForm.CmbGeshi.Text)
                    Assert.Equal("品牌", vForm.lbl_2.Text)
-                   Assert.Equal({"产品A", "标题一", "15"}, {vForm.TxtCpName.Text, vForm.TxtBt.Text, vForm.TxtNum.Text})
+                   Assert.Equal({"产品A", "标题一" & vbNewLine, "15"}, {vForm.TxtCpName.Text, vForm.TxtBt.Text, vForm.TxtNum.Text})
                    Assert.Equal({True, True, True, False}, {vForm.ChkRnd.Checked, vForm.Chk_Jrdjg.Checked, vForm.RbSjdq.Checked, vForm.RbLbDq.Checked})
                    Assert.Equal("当前文件：" & vPath, vForm.Txt_FilePath.Text)
                    Assert.Equal({"配置已经保存"}, Answering(Sub() Raise(vForm, "ButSave_Click")))
@@ -83,6 +83,26 @@ Public Class ConfigurationTests
                    Answering(Sub() Raise(vForm, "ButOpen_Click"), vPath)
                    Assert.Equal({"表1", "表2", "表3", "表4", "表10"}, {vForm.lbl_1.Text, vForm.lbl_2.Text, vForm.lbl_3.Text, vForm.lbl_4.Text, vForm.lbl_10.Text})
                    Assert.Equal({"k1", "k2", "t", "y", "h", "s"}, {vForm.Lst1, vForm.Lst2, vForm.Lst3, vForm.Lst4, vForm.Lst10}.SelectMany(Function(x) Items(x)))
+                   Assert.Equal({"", "标题数量：0"}, {vForm.TxtBt.Text, vForm.Lbl1.Text})
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub TitlesAppendedAfterReopenGoOnNewLines()
+        RunSta(Sub()
+                   Dim vForm As From1 = NewFrom1()
+                   Dim vPath As String = NewPath()
+                   Answering(Sub() Raise(vForm, "ButDq2_Click"), "东" & vbLf & "西")
+                   vForm.CmbGeshi.Text = "[地区]店"
+                   vForm.Chk_Jrdjg.Checked = True
+                   Answering(Sub() Raise(vForm, "But_Shell_Click"))
+                   Answering(Sub() Raise(vForm, "ButSaveTo_Click"), vPath)
+                   Answering(Sub() Raise(vForm, "ButOpen_Click"), vPath)
+                   Assert.Equal("标题数量：2", vForm.Lbl1.Text)
+                   Answering(Sub() Raise(vForm, "ButDq2_Click"), "西" & vbLf & "南")
+                   vForm.CmbGeshi.Text = "[地区]店"
+                   Answering(Sub() Raise(vForm, "But_Shell_Click"))
+                   Assert.Equal("东店" & vbNewLine & "西店" & vbNewLine & "南店" & vbNewLine, vForm.TxtBt.Text)
                End Sub)
     End Sub
 

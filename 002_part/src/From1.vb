@@ -511,6 +511,9 @@ Public Class From1
 
             设置配置(TxtBt, "标题")
             TxtBt.Text = TxtBt.Tag.InnerText.Trim
+            ' The stored titles are trimmed. Generated titles each end in vbNewLine, and appending
+            ' and the title count rely on that, so a reopened list gets its last line break back.
+            If TxtBt.Text <> "" Then TxtBt.Text &= vbNewLine
 
             设置配置(TxtNum, "TxtNum")
             TxtNum.Text = TxtNum.Tag.InnerText.Trim
