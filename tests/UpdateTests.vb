@@ -129,6 +129,9 @@ Public Class SubmitTests
             vSubmit.GetModelStram(vServer.Url).CopyTo(vStream)
             Assert.Equal(GBK.GetBytes("中文页"), vStream.ToArray())
         End Using
+        Dim vRefused As New Submit
+        Assert.Null(vRefused.GetModelStram(New Uri("http://127.0.0.1:" & LocalServer.FreePort() & "/")))
+        Assert.NotEqual("", vRefused.ErrText)
     End Sub
 
     <Fact>
@@ -179,11 +182,13 @@ Public Class UtilitiesTests
         Assert.Equal("2", Utilities.GetVar("a=1&b=2", "b"))
         Assert.Equal("1", Utilities.GetVar("a=1&b=2", "a"))
         Assert.Equal("", Utilities.GetVar("a=1", "c"))
+        Assert.Equal("2", Utilities.GetVar("ab=1&b=2", "b"))
         Dim vUtilities As New Utilities
         Assert.Equal("a=9&b=2", vUtilities.SetVar("a=1&b=2", "a", "9"))
         Assert.Equal("a=1&b=9", vUtilities.SetVar("a=1&b=2", "b", "9"))
         Assert.Equal("a=1&c=3", vUtilities.SetVar("a=1", "c", "3"))
         Assert.Equal("c=3", vUtilities.SetVar("", "c", "3"))
+        Assert.Equal("ab=1&b=9", vUtilities.SetVar("ab=1&b=2", "b", "9"))
     End Sub
 
     <Fact>
@@ -208,6 +213,7 @@ Public Class UtilitiesTests
         Dim vPath As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".txt")
         Utilities.SaveStringToFile("中文", vPath)
         Assert.Equal(Encoding.Default.GetBytes("中文"), File.ReadAllBytes(vPath))
+        Assert.ThrowsAny(Of IOException)(Sub() Utilities.SaveStringToFile("中文", Path.Combine(vPath, "a.txt")))
     End Sub
 
     <Fact>

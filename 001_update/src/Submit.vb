@@ -194,10 +194,14 @@ Public Class Submit
         wReq.ContentType = "application/x-www-form-urlencoded"
         byPostdata = tEncoding.GetBytes(strPostdata)
         wReq.ContentLength = byPostdata.Length
-        wReq.GetRequestStream().Write(byPostdata, 0, byPostdata.Length)
+        Dim newStream As Stream = wReq.GetRequestStream()
+        newStream.Write(byPostdata, 0, byPostdata.Length)
+        newStream.Close()
         wResp = DirectCast(wReq.GetResponse(), HttpWebResponse)
         wStream = New StreamReader(wResp.GetResponseStream(), Encoding.GetEncoding(strEncoding))
-        Return wStream.ReadToEnd()
+        OpenReadWithHttps = wStream.ReadToEnd()
+        wStream.Close()
+        wResp.Close()
     End Function
 
     ''' <summary>
@@ -291,6 +295,7 @@ Public Class Submit
         Dim resStream As Stream = tRsp.GetResponseStream
         If IsNothing(resStream) Then
             vErrorDescription = "可能是 tRsp.GetResponseStream 有问题"
+            tRsp.Close()
             Return Nothing
         End If
         Try
@@ -298,6 +303,7 @@ Public Class Submit
             tStrRsp = sr.ReadToEnd
         Catch Exp As Exception
             vErrorDescription = Exp.Message
+            tRsp.Close()
             Return Nothing
         End Try
         If Not IsNothing(tReq) Then tReq.Abort()
@@ -427,6 +433,8 @@ Public Class Submit
             vErrorDescription = Ex.Message
             tRsp = Ex.Response
         End Try
+        ' A timeout or a failed connection leaves no response: Nothing, with the message in ErrText.
+        If IsNothing(tRsp) Then Return vRetStream
         Try
             ' Cookie errors are ignored so the page body is still returned.
             Dim tStr As String = tRsp.Headers.Get("Set-Cookie")
@@ -555,6 +563,7 @@ Public Class Submit
         Catch Ex As WebException
             vErrorDescription = Ex.Message
             tRsp = Ex.Response
+            If Not IsNothing(tRsp) Then tRsp.Close()
             Return ""
         End Try
         Dim tEncodeName As String

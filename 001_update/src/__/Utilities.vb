@@ -71,9 +71,9 @@ Public Class Utilities
         Dim vTempStr = ""
         Dim vTempValue = 0
         For i = 0 To vValues.Length - 1
-            ' Every position is swapped with a random index anywhere in the array. An empty array
-            ' skips the loop.
-            vTempValue = getRndNumber(vValues.Length - 1)
+            ' Every position is swapped with itself or a later one, so every order is equally
+            ' likely. An empty array skips the loop.
+            vTempValue = i + getRndNumber(vValues.Length - 1 - i)
             vTempStr = vValues(i)
 
             vValues(i) = vValues(vTempValue)
@@ -90,7 +90,7 @@ Public Class Utilities
         For i = 0 To vValues.Length - 1
             ' The same random index is used for both arrays, so paired items stay aligned.
             ' vValues1 must be at least as long as vValues.
-            vTempValue = getRndNumber(vValues.Length - 1)
+            vTempValue = i + getRndNumber(vValues.Length - 1 - i)
             vTempStr = vValues(i)
             vTempvTemp1 = vValues1(i)
 
@@ -106,9 +106,8 @@ Public Class Utilities
     '数组去重
     Public Function ArrayDelDuplicate(ByVal vValues() As String) As String()
         Dim i, j, ix As Integer
-        ' Starts with one Nothing slot, so if every value ends up empty the result still has
-        ' length 1.
-        Dim vNewArray(0) As String
+        ' Starts empty, so if every value ends up empty the result has length 0.
+        Dim vNewArray(-1) As String
         i = 0
         j = 0
         ix = 0
@@ -136,8 +135,8 @@ Public Class Utilities
     Shared Function GetVar(ByVal Expression As Object, ByVal Name As Object) As String
         Dim Where_Renamed As Object
         Dim StartPos As Object
-        ' Case-sensitive search for the first occurrence of Name followed by "=".
-        Where_Renamed = InStr(1, Expression, Name & "=", CompareMethod.Binary)
+        ' Case-sensitive search for the first pair named Name: "&" marks where a name starts.
+        Where_Renamed = InStr(1, "&" & Expression, "&" & Name & "=", CompareMethod.Binary)
         If Where_Renamed = 0 Then
             GetVar = ""
             Exit Function
@@ -163,7 +162,7 @@ Public Class Utilities
             Exit Function
         End If
         'Find the apropriate name/value in the string
-        Where_Renamed = InStr(1, Expression, vName & "=", CompareMethod.Binary)
+        Where_Renamed = InStr(1, "&" & Expression, "&" & vName & "=", CompareMethod.Binary)
         If Where_Renamed = 0 Then  'not there
             ' Avoids a leading '&' when the text starts empty.
             If Expression = "" Then
@@ -318,9 +317,9 @@ Public Class Utilities
         If FileName = "" Then
             Exit Sub
         End If
-        ' Any error is swallowed, and the caller gets no signal.
+        ' Any error reaches the caller, and the file is closed either way.
+        Dim FS As System.IO.FileStream = Nothing
         Try
-            Dim FS As System.IO.FileStream
             ' File.Create overwrites an existing file.
             FS = IO.File.Create(FileName)
             ' Encoding.Default is the system ANSI code page, so characters outside it are not
@@ -330,6 +329,9 @@ Public Class Utilities
             FS.Close()
             FS = Nothing
         Catch Ex As Exception
+            Throw
+        Finally
+            If Not IsNothing(FS) Then FS.Close()
         End Try
     End Sub
     Public Shared Function getXmlNodeInnerText(ByRef vXmlNode As Xml.XmlNode, ByVal vNodeTagName As String) As String
