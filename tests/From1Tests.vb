@@ -130,6 +130,17 @@ Public Class ConfigurationTests
                    Assert.Contains("乙^FGF^", File.ReadAllText(vPath))
                End Sub)
     End Sub
+
+    <Fact>
+    Sub ClosingAnEditedNewConfigurationAsksToSaveItAs()
+        RunSta(Sub()
+                   Dim vForm As From1 = NewFrom1()
+                   Dim vPath As String = NewPath()
+                   Answering(Sub() Raise(vForm, "ButKey_Click"), "甲")
+                   Assert.Equal({"配置已经修改过了，是否保存？"}, Answering(Sub() vForm.Close(), DialogResult.Yes, vPath))
+                   Assert.Contains("甲^FGF^", File.ReadAllText(vPath))
+               End Sub)
+    End Sub
 End Class
 
 Public Class GenerateTests

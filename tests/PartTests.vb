@@ -77,3 +77,19 @@ Public Class InputDialogTests
                End Sub)
     End Sub
 End Class
+
+Public Class TextHelperTests
+    <Fact>
+    Sub PairsAreCountedCutAndDeletedAtTheirMarkers()
+        Assert.Equal(2, 判断有多少之间的文本("""a"" ""b""", """", """", T区分大小写.区分大小写))
+        Assert.Equal("", 取跳间文本("[a][b]", "[", "]", 0, 0, 3, T区分大小写.区分大小写))
+        Assert.Equal("b", 删除指定之间的文本("[a]b", "[", "]", 2, 0, True, False, T区分大小写.区分大小写))
+    End Sub
+
+    <Fact>
+    Sub NamesAndSeparatorsAreMatchedWhole()
+        Assert.Equal("b", GetRightStr("a::b", "::"))
+        Assert.Equal("ab=1&b=9", 函数.SetVar("ab=1&b=2", "b", "9"))
+        Assert.Equal("ab=1&b=9", New 公共类().SetVar("ab=1&b=2", "b", "9"))
+    End Sub
+End Class

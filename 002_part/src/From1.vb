@@ -4,15 +4,15 @@ Public Class From1
 
     Private Sub From1_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
-            ' This saves only when a file path is known. A new, never-saved config is dropped
-            ' without asking. Errors are swallowed so that closing is never blocked.
-            If v已经编辑过 = True AndAlso vFilePath <> "" Then
+            ' An edited config is saved in place, or through 另存为 when it has no file yet. A
+            ' failed save is shown; closing is never blocked.
+            If v已经编辑过 = True Then
                 If MsgBox("配置已经修改过了，是否保存？", vbYesNo + MsgBoxStyle.Information, "系统提示：") = vbYes Then
-                    vXml.Save(vFilePath)
+                    If vFilePath = "" Then ButSaveTo_Click(sender, e) Else vXml.Save(vFilePath)
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, , "保存标题配置文件出错提示：")
         End Try
     End Sub
 
@@ -1285,6 +1285,7 @@ Public Class From1
                 ' used in templates and is saved with the config.
                 xattr.Value = txt_tem.Text
                 lbl.Text = txt_tem.Text
+                v已经编辑过 = True
 
                 Select Case lbl.Name
                     Case "lbl_1"

@@ -59,7 +59,7 @@ NotInheritable Class Program
         '返回当前进程
         For Each LcSysP In System.Diagnostics.Process.GetProcessesByName(ThisP.ProcessName)
             '返回与当前进程名称相同的进程
-            If (LcSysP.Id <> ThisP.Id) AndAlso System.Reflection.Assembly.GetExecutingAssembly().Location.Replace("/", "\") = ThisP.MainModule.FileName Then
+            If (LcSysP.Id <> ThisP.Id) AndAlso System.Reflection.Assembly.GetExecutingAssembly().Location.Replace("/", "\") = LcSysP.MainModule.FileName Then
                 '如果进程名称相同而ID不同则表示当前程序已有一个副本正在运行
                 Return LcSysP
             End If

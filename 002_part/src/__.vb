@@ -61,7 +61,7 @@ Module 函数
             ' If the search text is not found, the whole input is returned, not a default.
             Return tStr
         Else
-            Return Right(tStr, Len(tStr) - PosValue)
+            Return Right(tStr, Len(tStr) - PosValue - Len(tValue) + 1)
         End If
     End Function
 #End Region
@@ -295,7 +295,7 @@ Module 函数
             If 位置 = 0 Then Exit Do
             位置 = InStr(位置 + Len(字符开始端), 被搜寻的文本, 字符结束端, 区分大小写)
             If 位置 = 0 Then Exit Do
-            位置 = 位置 + Len(字符结束端) - 1
+            位置 = 位置 + Len(字符结束端)
             数量 = 数量 + 1
         Loop
         Return 数量
@@ -321,8 +321,9 @@ Module 函数
                 Next
             End If
             位置 = InStr(位置, 被搜寻的文本, 字符开始端, 区分大小写)
+            If 位置 = 0 Then Return ""
             临时变量 = Right(被搜寻的文本, Len(被搜寻的文本) - 位置 + 1 + 字符开始端增加数)
-            If 字符开始端增加数 > 1 Then
+            If 字符开始端增加数 > 0 Then
                 位置 = InStr(1 + 字符开始端增加数, 临时变量, 字符结束端, 区分大小写)
             Else
                 位置 = InStr(1, 临时变量, 字符结束端, 区分大小写)
@@ -383,7 +384,7 @@ Module 函数
             If 寻找起点 = 0 Then
                 Return 剩余文本
             Else
-                临时变量 = 临时变量 + Left(剩余文本, 寻找起点 - 字符开始端增加数 - 1)
+                临时变量 = 临时变量 + Left(剩余文本, Math.Max(寻找起点 - 字符开始端增加数 - 1, 0))
                 剩余文本 = Right(剩余文本, Len(剩余文本) - 寻找起点 + 1 + 字符开始端增加数)
                 寻找起点 = InStr(1, 剩余文本, 字符结束端, 区分大小写)
                 If 寻找起点 = 0 Then
@@ -404,7 +405,7 @@ Module 函数
                 If 寻找起点 = 0 Then
                     Return 被搜寻的文本
                 Else
-                    Return Left(剩余文本, 寻找起点 - 1 - 字符开始端增加数) + 临时变量
+                    Return Left(剩余文本, Math.Max(寻找起点 - 1 - 字符开始端增加数, 0)) + 临时变量
                 End If
             End If
         End If
@@ -416,7 +417,7 @@ Module 函数
         If 位置 = 0 Then
             Return 被搜寻的文本
         Else
-            左边文本 = Left(被搜寻的文本, 位置 - 1 - 字符开始端增加数)
+            左边文本 = Left(被搜寻的文本, Math.Max(位置 - 1 - 字符开始端增加数, 0))
             位置 = InStrRev(被搜寻的文本, 字符结束端, , 区分大小写)
             If 位置 = 0 Then
                 Return 被搜寻的文本
@@ -450,7 +451,7 @@ Module 函数
             If 位置 <> 0 Then
                 If 位置 - 1 > 字符开始端增加数 Then
                     左边文本 = Left(文本, 位置 - 1 - 字符开始端增加数)
-                    位置 = InStr(位置 + Len(字符开始端) + 字符开始端增加数, 文本, 字符结束端, 区分大小写)
+                    位置 = InStr(位置 + Len(字符开始端), 文本, 字符结束端, 区分大小写)
                 Else
                     左边文本 = Left(文本, 位置 - 1)
                     位置 = InStr(位置 + Len(字符开始端), 文本, 字符结束端, 区分大小写)
@@ -553,9 +554,10 @@ Module 函数
             SetVar = Expression
         Else
             Dim i
-            ' This is a plain substring search for Name=. For example, SetVar("a=1&b=2","a","9")
-            ' gives "a=9&b=2". cValue is inserted as given, with no encoding.
-            i = InStr(Expression, Name & "=")
+            ' Name= is found only at the start of a pair, not at the end of a longer name. For
+            ' example, SetVar("a=1&b=2","a","9") gives "a=9&b=2". cValue is inserted as given, with
+            ' no encoding.
+            i = InStr("&" & Expression, "&" & Name & "=")
             If i = 0 Then
                 If Expression = "" Then
                     SetVar = Name & "=" & cValue

@@ -63,8 +63,8 @@ Class 公共类
         Dim Rndnum As Integer = 0
         Dim tmpStr As String = ""
         For i = 0 To vValues.Length - 1
-            ' Each position swaps with any position in the whole array, not only later ones.
-            Rndnum = getRndNumber(vValues.Length - 1)
+            ' Each position swaps with itself or a later one, so every order is equally likely.
+            Rndnum = i + getRndNumber(vValues.Length - 1 - i)
             tmpStr = vValues(i)
             vValues(i) = vValues(Rndnum)
             vValues(Rndnum) = tmpStr
@@ -81,7 +81,7 @@ Class 公共类
         Dim tmpStr As String = ""
         Dim tmpStrLong As Long = 0
         For i = 0 To vValues.Length - 1
-            Rndnum = getRndNumber(vValues.Length - 1)
+            Rndnum = i + getRndNumber(vValues.Length - 1 - i)
             tmpStr = vValues(i)
             tmpStrLong = vValues1(i)
             vValues(i) = vValues(Rndnum)
@@ -99,7 +99,7 @@ Class 公共类
 
     '返回值：去除重复项和空字符串项后的数组
     Function ArrayDelDuplicate(ByVal vValues() As String) As String()
-        Dim vOutResult(0) As String
+        Dim vOutResult(-1) As String
         Dim i As Integer = 0, i2 As Integer = 0, i3 As Integer = 0
         For i = 0 To vValues.Length - 1
             ' Later duplicates are blanked in the caller's array too, since its elements are
@@ -117,7 +117,7 @@ Class 公共类
                 i3 = i3 + 1
             End If
         Next
-        ' With no non-empty items this is a one-element array holding Nothing, not an empty array.
+        ' With no non-empty items this is an empty array.
         Return vOutResult
     End Function
 
@@ -135,7 +135,7 @@ Class 公共类
         End If
         ' Example: SetVar("a=1&b=2", "a", 5) finds J = 1, keeps "&b=2" after the old value and
         ' returns "a=5&b=2".
-        J = InStr(1, Expression, Name & "=")
+        J = InStr(1, "&" & Expression, "&" & Name & "=")
         If J = 0 Then
             '所给变数不存在
             '如果是空的 (亦即没有任何变数)，那么直接加入所给变数及数值:
