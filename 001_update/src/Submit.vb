@@ -220,8 +220,8 @@ Public Class Submit
         tReq = HttpWebRequest.Create(vUri)
         ' Sends Accept-Encoding and unpacks gzip or deflate, so the reader below sees plain text.
         tReq.AutomaticDecompression = DecompressionMethods.Deflate Or DecompressionMethods.GZip
-        Dim k As Byte()
-        k = vEncode.GetBytes(vPostString)
+        Dim byPostdata As Byte()
+        byPostdata = vEncode.GetBytes(vPostString)
         tReq.Method = "POST"
         tReq.KeepAlive = True
         ' Timeout is in milliseconds; 0 means 15000.
@@ -238,11 +238,11 @@ Public Class Submit
         tReq.UserAgent = "Mozilla/5.0 (compatible; MSIE 9.0; Windows NT 6.1; WOW64; Trident/5.0)"
         ' Must equal the number of bytes written below, so it comes from the encoded array, not
         ' the string length.
-        tReq.ContentLength = k.Length
+        tReq.ContentLength = byPostdata.Length
         tReq.Proxy = vProxy
         Try
             Dim newStream As Stream = tReq.GetRequestStream()
-            newStream.Write(k, 0, k.Length)
+            newStream.Write(byPostdata, 0, byPostdata.Length)
             newStream.Close()
             Try
                 tRsp = tReq.GetResponse()

@@ -33,17 +33,17 @@ Public Class Utilities
         Return t.ToUpper
     End Function
     Public Shared Function getRndString2(ByVal v数量 As Integer, Optional 字符 As String = "") As String
-        Dim 可选字符十六进制931 As String = 字符
-        If 可选字符十六进制931 = "" Then
-            可选字符十六进制931 = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ+-=!@#"
+        Dim 可选字符 As String = 字符
+        If 可选字符 = "" Then
+            可选字符 = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ+-=!@#"
         End If
         Dim t As String = ""
         Dim i = 0, u = 0
         For i = 1 To v数量
             ' Mid is 1-based, so the +1 shifts 0..Count-1 to 1..Count. With the default 58
             ' characters that is 1..58.
-            u = getRndNumber(可选字符十六进制931.Count - 1) + 1
-            t = t & Mid(可选字符十六进制931, u, 1)
+            u = getRndNumber(可选字符.Count - 1) + 1
+            t = t & Mid(可选字符, u, 1)
         Next
         Return t
     End Function
@@ -86,18 +86,18 @@ Public Class Utilities
         Dim i = 0
         Dim vTempStr = ""
         Dim vTempValue = 0
-        Dim vTempvTemp1 As Long = 0
+        Dim vTempLong As Long = 0
         For i = 0 To vValues.Length - 1
             ' The same random index is used for both arrays, so paired items stay aligned.
             ' vValues1 must be at least as long as vValues.
             vTempValue = i + getRndNumber(vValues.Length - 1 - i)
             vTempStr = vValues(i)
-            vTempvTemp1 = vValues1(i)
+            vTempLong = vValues1(i)
 
             vValues(i) = vValues(vTempValue)
             vValues1(i) = vValues1(vTempValue)
 
-            vValues1(vTempValue) = vTempvTemp1
+            vValues1(vTempValue) = vTempLong
             vValues(vTempValue) = vTempStr
 
         Next
@@ -133,28 +133,28 @@ Public Class Utilities
     End Function
 
     Shared Function GetVar(ByVal Expression As Object, ByVal Name As Object) As String
-        Dim Where_Renamed As Object
+        Dim Position As Object
         Dim StartPos As Object
         ' Case-sensitive search for the first pair named Name: "&" marks where a name starts.
-        Where_Renamed = InStr(1, "&" & Expression, "&" & Name & "=", CompareMethod.Binary)
-        If Where_Renamed = 0 Then
+        Position = InStr(1, "&" & Expression, "&" & Name & "=", CompareMethod.Binary)
+        If Position = 0 Then
             GetVar = ""
             Exit Function
         End If
         'find the start pos
-        StartPos = Right(Expression, Len(Expression) - Where_Renamed - Len(Name))
+        StartPos = Right(Expression, Len(Expression) - Position - Len(Name))
         'then at that point, find the and (only if there is one...)
-        Where_Renamed = InStr(1, StartPos, "&", CompareMethod.Binary)
+        Position = InStr(1, StartPos, "&", CompareMethod.Binary)
         ' With no '&' after the key, the value runs to the end. GetVar("a=1&b=2","b") takes
         ' Right(s, 7-5-1) = "2".
-        If Where_Renamed = 0 Then
+        If Position = 0 Then
             GetVar = StartPos
         Else
-            GetVar = Left(StartPos, Where_Renamed - 1)
+            GetVar = Left(StartPos, Position - 1)
         End If
     End Function
     Function SetVar(ByVal Expression As String, ByVal vName As String, ByVal vValue As String) As String
-        Dim Where_Renamed As Object
+        Dim Position As Object
         Dim Start As Object
         ' An empty name leaves the text unchanged.
         If vName = "" Then
@@ -162,8 +162,8 @@ Public Class Utilities
             Exit Function
         End If
         'Find the apropriate name/value in the string
-        Where_Renamed = InStr(1, "&" & Expression, "&" & vName & "=", CompareMethod.Binary)
-        If Where_Renamed = 0 Then  'not there
+        Position = InStr(1, "&" & Expression, "&" & vName & "=", CompareMethod.Binary)
+        If Position = 0 Then  'not there
             ' Avoids a leading '&' when the text starts empty.
             If Expression = "" Then
                 SetVar = vName & "=" & vValue
@@ -173,15 +173,15 @@ Public Class Utilities
             Exit Function
         End If
         ' Start keeps everything before the key, including its preceding '&'.
-        Start = Left(Expression, Where_Renamed - 1) 'before the '&'
-        Expression = Right(Expression, Len(Expression) - (Where_Renamed - 1)) 'after the '&'
+        Start = Left(Expression, Position - 1) 'before the '&'
+        Expression = Right(Expression, Len(Expression) - (Position - 1)) 'after the '&'
         'make sure that it contains the '&' character
-        Where_Renamed = InStr(1, Expression, "&", CompareMethod.Binary)
-        If Where_Renamed = 0 Then
+        Position = InStr(1, Expression, "&", CompareMethod.Binary)
+        If Position = 0 Then
             SetVar = Start & vName & "=" & vValue
         Else
             ' Keeps the '&' and the pairs after it. SetVar("a=1&b=2","a","9") gives "a=9&b=2".
-            Expression = Right(Expression, Len(Expression) + 1 - Where_Renamed)
+            Expression = Right(Expression, Len(Expression) + 1 - Position)
             SetVar = Start & vName & "=" & vValue & Expression
         End If
     End Function
@@ -222,11 +222,11 @@ Public Class Utilities
             Dim v结果 As String() = (Function(v原始文档 As String, vRegexPatternStr As String) As String()
                                        Dim Myregex As New System.Text.RegularExpressions.Regex(vRegexPatternStr)
                                        Dim h As String() = {}                                      '初始化数组
-                                       Dim myM8 As System.Text.RegularExpressions.MatchCollection '初始化对象组
-                                       myM8 = Myregex.Matches(v原始文档)
-                                       For ix = 0 To myM8.Count - 1
+                                       Dim myMatches As System.Text.RegularExpressions.MatchCollection '初始化对象组
+                                       myMatches = Myregex.Matches(v原始文档)
+                                       For ix = 0 To myMatches.Count - 1
                                            ReDim Preserve h(ix)
-                                           h(ix) = myM8(ix).Value
+                                           h(ix) = myMatches(ix).Value
                                        Next
                                        Return h
                                    End Function)(vSourceString, vRegexPattern)
@@ -275,25 +275,23 @@ Public Class Utilities
     Public Shared Function HtmlToString(ByVal vSourceHTML As String) As String
         ' Source line breaks are removed first, so the only breaks in the result come from tags.
         Dim 结果字符串 = vSourceHTML.Replace(vbNewLine, "")
-        Dim Str = (Function(v原始文档 As String)
-                       Dim T = ""
-                       ' T is empty, so the pattern is "<.*?>", which lazily matches each tag up
-                       ' to its first '>'.
-                       Dim TrRegex As New System.Text.RegularExpressions.Regex("<" & T & ".*?>")
-                       Dim h As String() = {}
-                       Dim myM8 As System.Text.RegularExpressions.MatchCollection '初始化对象组
-                       myM8 = TrRegex.Matches(v原始文档)
-                       For ix = 0 To myM8.Count - 1
-                           ReDim Preserve h(ix)
-                           h(ix) = myM8(ix).Value
-                       Next
-                       Return h
-                   End Function)(结果字符串)
+        Dim vTags = (Function(v原始文档 As String)
+                         ' The lazy pattern matches each tag up to its first '>'.
+                         Dim TrRegex As New System.Text.RegularExpressions.Regex("<.*?>")
+                         Dim h As String() = {}
+                         Dim myMatches As System.Text.RegularExpressions.MatchCollection '初始化对象组
+                         myMatches = TrRegex.Matches(v原始文档)
+                         For ix = 0 To myMatches.Count - 1
+                             ReDim Preserve h(ix)
+                             h(ix) = myMatches(ix).Value
+                         Next
+                         Return h
+                     End Function)(结果字符串)
 
         ' Replace removes every copy of a tag at once, so repeated tags find nothing on later
         ' passes.
-        For i = 0 To Str.Length - 1
-            Dim tStr = Str(i)
+        For i = 0 To vTags.Length - 1
+            Dim tStr = vTags(i)
             Dim sStr = ""
             ' Prefix checks: only opening BR, P, DIV and LI tags become newlines, and "<P" also
             ' matches tags such as "<PRE". Closing tags start with "</" and are removed.
@@ -363,7 +361,7 @@ Public Class Utilities
             tTargetNode = 配置文件.CreateNode(Xml.XmlNodeType.Element, vNodeTagName, "")
             tTargetNode.InnerText = ""
             If vAttributeName.Trim() <> "" Then
-                Dim tAttr As Xml.XmlAttribute = setXmlNodeAttribute(tTargetNode, vAttributeName, vAttributeValue)
+                setXmlNodeAttribute(tTargetNode, vAttributeName, vAttributeValue)
             End If
             ' A new node is appended as the last child.
             vXmlNode.AppendChild(tTargetNode)
@@ -390,7 +388,7 @@ Public Class Utilities
             Dim 配置文件 As Xml.XmlDocument = vXmlNode.OwnerDocument  '获取当前模板配置文件文档集模型
             tTargetNode = 配置文件.CreateNode(Xml.XmlNodeType.Element, vNodeTagName, "")
             If vAttributeName.Trim() <> "" Then
-                Dim tAttr As Xml.XmlAttribute = setXmlNodeAttribute(tTargetNode, vAttributeName, vAttributeValue)
+                setXmlNodeAttribute(tTargetNode, vAttributeName, vAttributeValue)
             End If
             vXmlNode.AppendChild(tTargetNode)
         End If
