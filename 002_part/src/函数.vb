@@ -94,15 +94,15 @@ Module 函数
 
     Public Sub Delay(ByVal mSec As Long)
         Dim Start As Long
-        Dim count As Integer = 1, ABC As Long
+        Dim count As Integer = 1, Current As Long
         Start = timeGetTime()
         Do
             count = count + 1
             ' The clock is read only every 1000 passes, while DoEvents runs on every pass. This
             ' keeps the window responsive until more than mSec milliseconds have passed.
             If count >= 1000 Then
-                ABC = timeGetTime()
-                If ABC - Start > mSec Then Exit Do
+                Current = timeGetTime()
+                If Current - Start > mSec Then Exit Do
                 count = 1
             End If
             Application.DoEvents()
@@ -200,8 +200,6 @@ Module 函数
         Dim 含有字符 As Long
 
         临时变量 = ""
-
-        被搜寻的文本 = 被搜寻的文本
 
         If 从尾部往头部搜 = False Then
 
@@ -491,7 +489,7 @@ Module 函数
             Dim OwnerDocument As XmlDocument = vXmlNode.OwnerDocument
             NewXmlNode = OwnerDocument.CreateNode(XmlNodeType.Element, vNodeTagName, "")
             NewXmlNode.InnerText = ""
-            If vAttributeName.Trim() <> "" Then Dim NewXmlNodeAttribute As XmlAttribute = setXmlNodeAttribute(NewXmlNode, vAttributeName, vAttributeValue)
+            If vAttributeName.Trim() <> "" Then setXmlNodeAttribute(NewXmlNode, vAttributeName, vAttributeValue)
             vXmlNode.AppendChild(NewXmlNode)
         End If
         Return NewXmlNode
@@ -507,7 +505,7 @@ Module 函数
         If IsNothing(NewXmlNode) Then
             Dim OwnerDocument As XmlDocument = vXmlNode.OwnerDocument
             NewXmlNode = OwnerDocument.CreateNode(XmlNodeType.Element, vNodeTagName, "")
-            If vAttributeName.Trim() <> "" Then Dim NewXmlNodeAttribute As XmlAttribute = setXmlNodeAttribute(NewXmlNode, vAttributeName, vAttributeValue)
+            If vAttributeName.Trim() <> "" Then setXmlNodeAttribute(NewXmlNode, vAttributeName, vAttributeValue)
             vXmlNode.AppendChild(NewXmlNode)
         End If
         ' This runs for both found and new nodes, and it replaces any child elements of the node
